@@ -1,0 +1,30 @@
+Namespace My.Resources
+
+    <Global.Microsoft.VisualBasic.HideModuleNameAttribute()> _
+    Friend Module Resources
+
+        Private resourceMan As Global.System.Resources.ResourceManager
+
+        Friend ReadOnly Property ResourceManager() As Global.System.Resources.ResourceManager
+            Get
+                If Object.ReferenceEquals(resourceMan, Nothing) Then
+                    resourceMan = New Global.System.Resources.ResourceManager("IxraNex.Resources", GetType(Resources).Assembly)
+                End If
+                Return resourceMan
+            End Get
+        End Property
+
+        Friend ReadOnly Property scroll() As System.Drawing.Bitmap
+            Get
+                Return CType(ResourceManager.GetObject("scroll"), System.Drawing.Bitmap)
+            End Get
+        End Property
+
+        Friend ReadOnly Property wood() As System.Drawing.Bitmap
+            Get
+                Return CType(ResourceManager.GetObject("wood"), System.Drawing.Bitmap)
+            End Get
+        End Property
+    End Module
+
+End Namespace
