@@ -27,7 +27,6 @@ start)
     cp out/standin-1.0.0.0/Standin.exe "$app/Alpha.exe"
     echo "Alpha is a stand-in program: it records each start in launched.txt." > "$app/Alpha.desc"
   fi
-  mkdir -p ~/Desktop
   python3 -m http.server 8765 --bind 127.0.0.1 --directory stubs/updates >/dev/null 2>&1 &
   trap "kill $!" EXIT
   cd "$app"

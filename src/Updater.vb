@@ -10,6 +10,7 @@ Public Class Updater
     ' Form1 shows the same instance again, so the check runs each time it becomes visible.
     Private Sub Updater_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.VisibleChanged
         If Not Visible Then Return
+        DialogResult = Windows.Forms.DialogResult.None
         ListView1.Items.Clear()
         Button1.Enabled = False
         Try

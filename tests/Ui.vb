@@ -18,13 +18,14 @@ Public MustInherit Class Ui
 
     Public Sub New()
         Environment.CurrentDirectory = Dir
-        For Each f In New String() {"Alpha.exe", "Bravo.exe", "Alpha.desc", "launched.txt"}
+        For Each f In New String() {"Alpha.exe", "Bravo.exe", "uninst.exe", "Alpha.desc", "launched.txt"}
             File.Delete(Path.Combine(Dir, f))
         Next
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
         If Form IsNot Nothing Then Form.Dispose()
+        Application.DoEvents()
     End Sub
 
     Protected Shared Sub Install(ByVal source As String, ByVal name As String)
@@ -72,9 +73,9 @@ Public MustInherit Class Ui
         Return CStr(box.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(box))
     End Function
 
-    ''' <summary>Waits up to 20 s for the stand-in programs to record a start.</summary>
-    Protected Shared Function WaitLaunched() As String
-        For i = 1 To 100
+    ''' <summary>Waits for the stand-in programs to record a start.</summary>
+    Protected Shared Function WaitLaunched(Optional ByVal seconds As Integer = 20) As String
+        For i = 1 To seconds * 5
             If File.Exists(Launched) Then
                 Threading.Thread.Sleep(200)
                 Return File.ReadAllText(Launched).Trim

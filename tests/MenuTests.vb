@@ -1,0 +1,69 @@
+Imports System.IO
+Imports Xunit
+
+Public Class MenuTests
+    Inherits Ui
+
+    Private Sub OpenMenu()
+        Form.ContextMenuStrip1.Show(Form.ListView1, New Point(5, 5))
+        Form.ContextMenuStrip1.Close()
+    End Sub
+
+    <Fact> Public Sub Desktop_shortcut_writes_Name_lnk_naming_the_program()
+        Install("Alpha", "Alpha")
+        Dim desktop As String = Environment.GetFolderPath(Environment.SpecialFolder.Desktop)
+        File.Delete(Path.Combine(desktop, "Alpha.lnk"))
+        Open()
+        Pick("Alpha")
+        Form.MakeDesktopShortcutToolStripMenuItem.PerformClick()
+        Assert.Contains("TargetPath=" & Dir & "\Alpha.exe", File.ReadAllLines(Path.Combine(desktop, "Alpha.lnk")))
+    End Sub
+
+    <Fact> Public Sub Dragging_a_program_out_writes_cache_lnk_and_dropping_it_back_launches_nothing()
+        Install("Alpha", "Alpha")
+        Dim lnk As String = Path.Combine(Dir, "cache", "Alpha.lnk")
+        File.Delete(lnk)
+        Open()
+        Dim item = Pick("Alpha")
+        Dim spot As Point = Form.ListView1.PointToScreen(New Point(item.Bounds.X + 20, item.Bounds.Y + 5))
+        Cursor.Position = spot
+        ' A click while the drag runs drops the shortcut back onto the item.
+        Threading.Tasks.Task.Run(Sub()
+                                     Threading.Thread.Sleep(1000)
+                                     Process.Start("xdotool", "click 1").WaitForExit()
+                                 End Sub)
+        Raise(Form.ListView1, "OnItemDrag", New ItemDragEventArgs(MouseButtons.Left, item))
+        Assert.Contains("TargetPath=" & Dir & "\Alpha.exe", File.ReadAllLines(lnk))
+        Assert.Equal("", WaitLaunched(3))
+    End Sub
+
+    <Fact> Public Sub Uninstall_through_the_helper_removes_the_files_and_the_item()
+        Install("Alpha", "Alpha")
+        File.WriteAllText(Path.Combine(Dir, "Alpha.desc"), "words")
+        Open()
+        Pick("Alpha")
+        OpenMenu()
+        Assert.True(Form.UninstallToolStripMenuItem.Available)
+        Dim said As String = ""
+        OnDialog(Sub(confirm)
+                     OnDialog(Sub(d) said = MessageText(d))
+                     confirm.DialogResult = DialogResult.Yes
+                 End Sub)
+        Form.UninstallToolStripMenuItem.PerformClick()
+        Assert.Equal("Uninstallation completed.", said)
+        Assert.False(File.Exists(Path.Combine(Dir, "Alpha.exe")) OrElse File.Exists(Path.Combine(Dir, "Alpha.desc")))
+        Assert.Equal(0, Form.ListView1.Items.Count)
+    End Sub
+
+    <Fact> Public Sub No_Uninstall_where_the_helper_does_not_list_the_program()
+        Install("Alpha", "Alpha")
+        Dim elsewhere As String = Path.Combine(Path.GetTempPath(), "ixranex-helper")
+        Directory.CreateDirectory(elsewhere)
+        File.Copy(Path.Combine(Dir, "Uninstallplugin.exe"), Path.Combine(elsewhere, "Uninstallplugin.exe"), True)
+        Environment.CurrentDirectory = elsewhere
+        Open()
+        Pick("Alpha")
+        OpenMenu()
+        Assert.False(Form.UninstallToolStripMenuItem.Available)
+    End Sub
+End Class
