@@ -4,11 +4,6 @@ Imports Xunit
 Public Class MenuTests
     Inherits Ui
 
-    Private Sub OpenMenu()
-        Form.ContextMenuStrip1.Show(Form.ListView1, New Point(5, 5))
-        Form.ContextMenuStrip1.Close()
-    End Sub
-
     <Fact> Public Sub Desktop_shortcut_writes_Name_lnk_naming_the_program()
         Install("Alpha", "Alpha")
         Dim desktop As String = Environment.GetFolderPath(Environment.SpecialFolder.Desktop)
@@ -26,13 +21,16 @@ Public Class MenuTests
         Open()
         Dim item = Pick("Alpha")
         Dim spot As Point = Form.ListView1.PointToScreen(New Point(item.Bounds.X + 20, item.Bounds.Y + 5))
-        Cursor.Position = spot
-        ' A click while the drag runs drops the shortcut back onto the item.
+        ' A click on the form beside the list ends the drag; the drop back onto the item then comes
+        ' as it would within the drag.
+        Dim away As Point = Form.PointToScreen(New Point(Form.ClientSize.Width - 3, Form.ClientSize.Height - 3))
         Threading.Tasks.Task.Run(Sub()
                                      Threading.Thread.Sleep(1000)
-                                     Process.Start("xdotool", "click 1").WaitForExit()
+                                     Process.Start("xdotool", "mousemove " & away.X & " " & away.Y & " click 1").WaitForExit()
                                  End Sub)
         Raise(Form.ListView1, "OnItemDrag", New ItemDragEventArgs(MouseButtons.Left, item))
+        Cursor.Position = spot
+        Raise(Form.ListView1, "OnDragDrop", New DragEventArgs(New DataObject(DataFormats.FileDrop, New String() {lnk}), 0, spot.X, spot.Y, DragDropEffects.All, DragDropEffects.All))
         Assert.Contains("TargetPath=" & Dir & "\Alpha.exe", File.ReadAllLines(lnk))
         Assert.Equal("", WaitLaunched(3))
     End Sub

@@ -50,6 +50,12 @@ Public MustInherit Class Ui
         Return item
     End Function
 
+    ''' <summary>Opens and closes the list's context menu, whose Opening sets what it offers.</summary>
+    Protected Sub OpenMenu()
+        Form.ContextMenuStrip1.Show(Form.ListView1, New Point(5, 5))
+        Form.ContextMenuStrip1.Close()
+    End Sub
+
     ''' <summary>Raises a control's event through its protected On... method.</summary>
     Protected Shared Sub Raise(ByVal target As Control, ByVal method As String, ByVal e As EventArgs)
         target.GetType().GetMethod(method, BindingFlags.Instance Or BindingFlags.NonPublic, Nothing, New Type() {e.GetType()}, Nothing).Invoke(target, New Object() {e})
