@@ -10,7 +10,7 @@ Public Class Form1Tests
         ' uninst is never listed, nor is version info without the company names.
         Install("Bravo", "uninst")
         Open()
-        Assert.Equal(New String() {"Alpha 1.1.0.0", "Bravo 1.0.0.0"}, Names())
+        Assert.Equal(New String() {"Alpha 1.1.0.0", "Bravo 1.0.0.0"}, Names(Form.ListView1))
         Assert.Equal(2, Form.ImageList1.Images.Count)
         Assert.Equal(New Integer() {0, 1}, Form.ListView1.Items.Cast(Of ListViewItem).Select(Function(i) i.ImageIndex).OrderBy(Function(i) i))
         Assert.DoesNotContain(Form.ListView1.Items.Cast(Of ListViewItem), Function(i) i.Text = "IxraNex" OrElse i.Text = "Uninstallplugin")
@@ -76,7 +76,7 @@ Public Class LaunchTests
         Open()
         Install("Bravo", "Bravo")
         Raise(Form.ListView1, "OnKeyDown", New KeyEventArgs(Keys.F5))
-        Assert.Equal(New String() {"Alpha 1.1.0.0", "Bravo 1.0.0.0"}, Names())
+        Assert.Equal(New String() {"Alpha 1.1.0.0", "Bravo 1.0.0.0"}, Names(Form.ListView1))
         Form.ListView1.Columns(0).Width = 300
         Assert.Equal(60, Form.ListView1.Columns(1).Width)
     End Sub

@@ -39,8 +39,9 @@ Public MustInherit Class Ui
         Application.DoEvents()
     End Sub
 
-    Protected Function Names() As String()
-        Return Form.ListView1.Items.Cast(Of ListViewItem).Select(Function(i) i.Text & " " & i.SubItems(1).Text).ToArray
+    ''' <summary>A list's items as "Name Version".</summary>
+    Protected Shared Function Names(ByVal list As ListView) As String()
+        Return list.Items.Cast(Of ListViewItem).Select(Function(i) i.Text & " " & i.SubItems(1).Text).ToArray
     End Function
 
     Protected Function Pick(ByVal name As String) As ListViewItem

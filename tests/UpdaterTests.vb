@@ -8,22 +8,18 @@ Public Class UpdaterTests
         IxraNex.My.MySettings.Default("UpdateServer") = address
     End Sub
 
-    Private Shared Function Listed(ByVal u As IxraNex.Updater) As String()
-        Return u.ListView1.Items.Cast(Of ListViewItem).Select(Function(i) i.Text & " " & i.SubItems(1).Text).ToArray
-    End Function
-
     <Fact> Public Sub Check_for_updates_installs_what_is_new_and_the_list_is_rebuilt()
         Serve(New Uri(Updates).AbsoluteUri & "/")
         Install("Bravo", "Alpha")
         Open()
         Dim seen As String() = Nothing
         OnDialog(Sub(d)
-                     seen = Listed(CType(d, IxraNex.Updater))
+                     seen = Names(CType(d, IxraNex.Updater).ListView1)
                      CType(d, IxraNex.Updater).Button1.PerformClick()
                  End Sub)
         Form.Button2.PerformClick()
         Assert.Equal(New String() {"Alpha 1.1.0.0", "Bravo 1.0.0.0"}, seen)
-        Assert.Equal(New String() {"Alpha 1.1.0.0", "Bravo 1.0.0.0"}, Names())
+        Assert.Equal(New String() {"Alpha 1.1.0.0", "Bravo 1.0.0.0"}, Names(Form.ListView1))
     End Sub
 
     <Fact> Public Sub Only_missing_programs_and_lower_versions_are_offered_each_time_it_is_shown()
@@ -31,7 +27,7 @@ Public Class UpdaterTests
         Install("Alpha", "Alpha")
         Dim seen As String() = Nothing, said As String = ""
         Dim look = Sub(d As Form)
-                       seen = Listed(CType(d, IxraNex.Updater))
+                       seen = Names(CType(d, IxraNex.Updater).ListView1)
                        said = CType(d, IxraNex.Updater).Label1.Text
                    End Sub
         OnDialog(look)
