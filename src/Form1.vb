@@ -284,9 +284,9 @@ Public Class Form1
                     Try
                         If e.Data.GetDataPresent(DataFormats.FileDrop) Then
                             Dim filenames As String() = e.Data.GetData(DataFormats.FileDrop)
-                            ' Only the first dropped file is passed, as the sole argument.
+                            ' Only the first dropped file is passed, quoted, as the sole argument.
                             Dim filen As String = filenames(0)
-                            Process.Start(prog, filen)
+                            Process.Start(prog, """" & filen & """")
                         End If
                     Catch : End Try
 
@@ -391,8 +391,9 @@ Public Class Form1
                 .Arguments = "list"
             End With
             pr.Start()
-            pr.WaitForExit()
+            ' The listing is read before waiting, so a helper that fills the pipe can finish.
             Dim L As String = pr.StandardOutput.ReadToEnd.ToLower
+            pr.WaitForExit()
             Dim LN As String = L.Trim(" ")
             ' A plain substring test, so the item qualifies whenever its lowercased name appears
             ' anywhere in the listing.

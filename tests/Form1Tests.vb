@@ -66,9 +66,9 @@ Public Class LaunchTests
         Dim item = Form.ListView1.Items(0)
         Dim spot As Point = Form.ListView1.PointToScreen(New Point(item.Bounds.X + 20, item.Bounds.Y + 5))
         Cursor.Position = spot
-        Dim data As New DataObject(DataFormats.FileDrop, New String() {"/tmp/dropped.txt"})
+        Dim data As New DataObject(DataFormats.FileDrop, New String() {"/tmp/dropped file.txt"})
         Raise(Form.ListView1, "OnDragDrop", New DragEventArgs(data, 0, spot.X, spot.Y, DragDropEffects.All, DragDropEffects.All))
-        Assert.Equal("Alpha /tmp/dropped.txt", WaitLaunched())
+        Assert.Equal("Alpha" & vbTab & "/tmp/dropped file.txt", WaitLaunched())
     End Sub
 
     <Fact> Public Sub F5_rebuilds_the_list_and_the_columns_keep_360_together()

@@ -64,4 +64,29 @@ Public Class MenuTests
         OpenMenu()
         Assert.False(Form.UninstallToolStripMenuItem.Available)
     End Sub
+
+    <Fact> Public Sub Uninstall_is_offered_after_a_listing_larger_than_the_pipe_buffer()
+        Install("Alpha", "Alpha")
+        Dim elsewhere As String = Path.Combine(Path.GetTempPath(), "ixranex-long-listing")
+        Directory.CreateDirectory(elsewhere)
+        File.Copy(Path.Combine(Dir, "Uninstallplugin.exe"), Path.Combine(elsewhere, "Uninstallplugin.exe"), True)
+        For i = 1 To 1000
+            File.WriteAllText(Path.Combine(elsewhere, i & New String("x"c, 100) & ".exe"), "")
+        Next
+        File.WriteAllText(Path.Combine(elsewhere, "Alpha.exe"), "")
+        Environment.CurrentDirectory = elsewhere
+        Open()
+        Pick("Alpha")
+        ' A helper still running after 10 s is stuck writing to a pipe nobody reads; it is stopped
+        ' so that the test ends.
+        Dim done As Boolean = False, stuck As Boolean = False
+        Threading.Tasks.Task.Run(Sub()
+                                     Threading.Thread.Sleep(10000)
+                                     If Not done Then stuck = True : Process.Start("pkill", "-f ""Uninstallplugin.exe list""")
+                                 End Sub)
+        OpenMenu()
+        done = True
+        Assert.False(stuck)
+        Assert.True(Form.UninstallToolStripMenuItem.Available)
+    End Sub
 End Class
