@@ -9,7 +9,7 @@ app=$PWD/out/app
 dotnet build src -o "$app"
 for p in WScriptShell Uninstallplugin; do dotnet build stubs/$p -o "$app"; done
 chmod +x "$app/Uninstallplugin.exe"
-gcc -shared -fPIC -o "$app/libshell32.so" stubs/shell32/shell32.c -l:libgdiplus.so.0
+for l in shell32 user32; do gcc -shared -fPIC -o "$app/lib$l.so" stubs/$l/$l.c -l:libgdiplus.so.0; done
 for v in 1.0.0.0 1.1.0.0; do
   dotnet build stubs/Standin -p:Version=$v -p:IntermediateOutputPath=obj/$v/ -o out/standin-$v
 done

@@ -13,7 +13,7 @@ Public Class Form1
 
     ''' <summary>
     ''' Set to False while one of our own items is being dragged, so dropping it back onto the list
-    ''' does not launch anything. DragDrop sets it back to True.
+    ''' does not launch anything. DragDrop, or ItemDrag once the drag ends, sets it back to True.
     ''' </summary>
     Dim allowdrops As Boolean = True
     ''' <summary>
@@ -108,6 +108,7 @@ Public Class Form1
         ByVal lpszExeFileName As String, _
         ByVal nIconIndex As Integer) As IntPtr
 
+    Private Declare Auto Function DestroyIcon Lib "user32" (ByVal hIcon As IntPtr) As Boolean
 
 #End Region
 
@@ -152,7 +153,9 @@ Public Class Form1
         Dim flags As SHGFI = SHGFI.Icon Or SHGFI.UseFileAttributes
         flags += IconSize
         SHGetFileInfo(Path, 256, shinfo, cbSFI, flags)
-        Return Icon.FromHandle(shinfo.hIcon).ToBitmap
+        ' ToBitmap makes a copy, so the shell's icon handle is destroyed once it is taken.
+        GetDefaultImage = Icon.FromHandle(shinfo.hIcon).ToBitmap
+        DestroyIcon(shinfo.hIcon)
     End Function
 
     Public Shared Function ImageToIcon(ByVal SourceImage As Image) As Icon
@@ -338,6 +341,7 @@ Public Class Form1
             ' if the item is dropped on the list.
             sender.DoDragDrop(data, DragDropEffects.Move)
         End If
+        allowdrops = True
     End Sub
 
 #Region "Descriptions"
@@ -457,7 +461,7 @@ Public Class Form1
                 End If
 
             Catch ex As Exception
-
+                MsgBox("Uninstallation failed." & vbCrLf & ex.Message, MsgBoxStyle.Critical)
             End Try
         End If
     End Sub

@@ -21,16 +21,19 @@ Public Class MenuTests
         Open()
         Dim item = Pick("Alpha")
         Dim spot As Point = Form.ListView1.PointToScreen(New Point(item.Bounds.X + 20, item.Bounds.Y + 5))
-        ' A click on the form beside the list ends the drag; the drop back onto the item then comes
-        ' as it would within the drag.
+        ' Within the drag the item is dropped back onto itself; a click on the form beside the list
+        ' then ends the drag.
         Dim away As Point = Form.PointToScreen(New Point(Form.ClientSize.Width - 3, Form.ClientSize.Height - 3))
         Threading.Tasks.Task.Run(Sub()
                                      Threading.Thread.Sleep(1000)
+                                     Form.BeginInvoke(Sub()
+                                                          Cursor.Position = spot
+                                                          Raise(Form.ListView1, "OnDragDrop", New DragEventArgs(New DataObject(DataFormats.FileDrop, New String() {lnk}), 0, spot.X, spot.Y, DragDropEffects.All, DragDropEffects.All))
+                                                      End Sub)
+                                     Threading.Thread.Sleep(500)
                                      Process.Start("xdotool", "mousemove " & away.X & " " & away.Y & " click 1").WaitForExit()
                                  End Sub)
         Raise(Form.ListView1, "OnItemDrag", New ItemDragEventArgs(MouseButtons.Left, item))
-        Cursor.Position = spot
-        Raise(Form.ListView1, "OnDragDrop", New DragEventArgs(New DataObject(DataFormats.FileDrop, New String() {lnk}), 0, spot.X, spot.Y, DragDropEffects.All, DragDropEffects.All))
         Assert.Contains("TargetPath=" & Dir & "\Alpha.exe", File.ReadAllLines(lnk))
         Assert.Equal("", WaitLaunched(3))
     End Sub
