@@ -101,7 +101,7 @@ Public Class Form1
        ByVal dwFileAttributes As Integer, _
        ByRef psfi As SHFILEINFO, _
        ByVal cbFileInfo As Integer, _
-       ByVal uFlagsn As SHGFI) As Integer
+       ByVal uFlags As SHGFI) As Integer
 
     Public Declare Auto Function ExtractIcon Lib "shell32" ( _
         ByVal hInstance As IntPtr, _
