@@ -205,13 +205,13 @@ Public Class Form1
                 ' before it was thrown.
                 Try
                     Dim v As FileVersionInfo = FileVersionInfo.GetVersionInfo(F)
-                    If v.LegalCopyright.ToString.ToLower.Trim.Contains("calvirix") Then
+                    If v.LegalCopyright.ToLower.Trim.Contains("calvirix") Then
                         islpp = True
                     End If
-                    If v.CompanyName.ToString.ToLower.Trim.Contains("calvirix") Then
+                    If v.CompanyName.ToLower.Trim.Contains("calvirix") Then
                         islpp = True
                     End If
-                    If v.CompanyName.ToString.ToLower.Trim.Contains("torrotix") Then
+                    If v.CompanyName.ToLower.Trim.Contains("torrotix") Then
                         islpp = True
                     End If
                 Catch ex As Exception
