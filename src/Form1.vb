@@ -288,8 +288,7 @@ Public Class Form1
                         If e.Data.GetDataPresent(DataFormats.FileDrop) Then
                             Dim filenames As String() = e.Data.GetData(DataFormats.FileDrop)
                             ' Only the first dropped file is passed, quoted, as the sole argument.
-                            Dim filen As String = filenames(0)
-                            Process.Start(prog, """" & filen & """")
+                            Process.Start(prog, """" & filenames(0) & """")
                         End If
                     Catch : End Try
 
@@ -396,12 +395,11 @@ Public Class Form1
             End With
             pr.Start()
             ' The listing is read before waiting, so a helper that fills the pipe can finish.
-            Dim L As String = pr.StandardOutput.ReadToEnd.ToLower
+            Dim listing As String = pr.StandardOutput.ReadToEnd.ToLower.Trim(" ")
             pr.WaitForExit()
-            Dim LN As String = L.Trim(" ")
             ' A plain substring test, so the item qualifies whenever its lowercased name appears
             ' anywhere in the listing.
-            If LN.Contains(Path.GetFileNameWithoutExtension(selectedprog).ToLower.Trim) Then
+            If listing.Contains(Path.GetFileNameWithoutExtension(selectedprog).ToLower.Trim) Then
                 UninstallToolStripMenuItem.Visible = IO.File.Exists(lppun)
             Else
                 UninstallToolStripMenuItem.Visible = False
